@@ -84,7 +84,7 @@ Public Class DDclient
         ReciveBox.SelectionColor = Color.Blue
         ReciveBox.SelectionStart = ReciveBox.TextLength
         ReciveBox.SelectedText = Format(Now(), "hh:mm:ss   ") & MyID & vbCr
-        If Mid(sText, 1, 1) = "{" And Not Mid(sText, sText.Length - 2) <> "}" & vbCrLf Then IsColor = True
+        If Mid(sText, 1, 1) = "{" And (sText.EndsWith("}" & vbCrLf) Or sText.EndsWith("}" & vbLf)) Then IsColor = True
         If IsColor Then
             ReciveBox.SelectedRtf = sText
         Else
@@ -281,8 +281,8 @@ Public Class DDclient
 
     Private Sub sckListen_Disconnected(ByVal sender As 点点.TGWinsock) Handles sckListen.Disconnected
         If sender.Equals(WkSocket) Then
-            RaiseEvent LinkOut(TarId, 0)
             PokeLink(sender, False)
+            RaiseEvent LinkOut(TarId, 0)
         End If
     End Sub
     Private Sub sckConnect_Connected(ByVal sender As 点点.TGWinsock) Handles sckConnect.Connected

@@ -213,6 +213,7 @@ Rhand:
         ByVal sTxt As String)
 
         Me.TarID = TarID
+        Timer1.Enabled = True
         Try
             sckConnect.RemoteIP = TarIP
             sckConnect.RemotePort = TarPort

@@ -101,7 +101,7 @@ Module Wordfunc
         Dim retVal As New String(Chr(0), 256)
 
         GetPrivateProfileString(Section, AppName, lpDefault, retVal, Len(retVal), FileName)
-        GetINI = Left$(retVal, InStr(retVal, Chr$(0)) - 1)
+        GetINI = Left$(retVal, InStr(retVal, Chr(0)) - 1)
     End Function
     Public Function WriteINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String, ByVal FileName As String) As Integer
         '---Parameter----

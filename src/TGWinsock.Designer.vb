@@ -1,4 +1,4 @@
-Class TFform
+Partial Class TGWinsock
     Inherits System.ComponentModel.Component
 
     <System.Diagnostics.DebuggerNonUserCode()> _
