@@ -136,6 +136,7 @@ Public Class ChatTests
         End Using
         Using p As New Pair(False)
             p.Open(p.A)
+            p.AliceChat.OpenF.InitialDirectory = EmptyFolder()
             Answering(Choose(path), Sub() p.AliceChat.Button5.PerformClick())
             ' Mono's RichTextBox pastes no pictures, so the picture is looked for on the clipboard.
             Assert.Equal(New Size(8, 8), CType(Clipboard.GetDataObject().GetData(GetType(Bitmap)), Bitmap).Size)

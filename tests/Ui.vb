@@ -63,6 +63,14 @@ Friend Module Ui
                End Sub
     End Function
 
+    ''' <summary>
+    ''' Mono's file dialog can hang on closing while it draws the thumbnails of the folder it
+    ''' shows, so a test's dialog opens in an empty folder.
+    ''' </summary>
+    Friend Function EmptyFolder() As String
+        Return IO.Directory.CreateDirectory(IO.Path.GetTempFileName() & ".d").FullName
+    End Function
+
     Friend Function OpenForm(Of T As Form)() As T
         For Each f As Form In Application.OpenForms
             If TypeOf f Is T Then Return f

@@ -1,0 +1,81 @@
+Public Class FileTests
+    Private Function MakeFile(ByVal size As Integer) As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "send" & Guid.NewGuid().ToString("N") & ".bin")
+        Dim bytes(size - 1) As Byte
+        Call New Random(size).NextBytes(bytes)
+        IO.File.WriteAllBytes(path, bytes)
+        Return path
+    End Function
+
+    Private Function Target() As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), "recv" & Guid.NewGuid().ToString("N") & ".bin")
+    End Function
+
+    ''' <summary>Waits for bob's receive window to offer the file, and saves it.</summary>
+    Private Function Save(ByVal path As String) As FileRcv
+        WaitFor(Function() OpenForm(Of FileRcv)() IsNot Nothing AndAlso OpenForm(Of FileRcv)().Visible)
+        Dim rcv As FileRcv = OpenForm(Of FileRcv)()
+        Answering(Choose(path), Sub() rcv.btnSave.PerformClick())
+        Return rcv
+    End Function
+
+    <Fact>
+    Public Sub DroppedFileArrivesByteForByte()
+        Dim source As String = MakeFile(50000), saved As String = Target()
+        Using p As New Pair()
+            p.Send("hi")
+            Dim files As New DataObject(DataFormats.FileDrop, New String() {source})
+            Fire(p.AliceChat, "OnDragDrop", New DragEventArgs(files, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+            Dim rcv As FileRcv = Save(saved)
+            WaitFor(Function() p.BobChat.ReciveBox.Text.Contains("接收完毕！"))
+            Assert.Equal(IO.File.ReadAllBytes(source), IO.File.ReadAllBytes(saved))
+            Assert.True(rcv.cmdOpen.Enabled)
+            WaitFor(Function() OpenForm(Of FileSend)().lblStatus.Text.EndsWith("发送完毕！"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FileChosenInTheDialogCanBeRejected()
+        Dim source As String = MakeFile(5000)
+        Dim seen As New List(Of String)
+        Using p As New Pair()
+            p.Send("hi")
+            p.AliceChat.btnSendFile.PerformClick()
+            Dim dialog As sdrFrm = OpenForm(Of sdrFrm)()
+            Answering(Dismiss(seen), Sub() dialog.Button2.PerformClick())
+            Assert.Equal("请选择要发送的文件！", seen(0))
+            dialog.chooseFile.InitialDirectory = EmptyFolder()
+            Answering(Choose(source), Sub() dialog.Button1.PerformClick())
+            dialog.TextBox1.Text = "see you"
+            dialog.Button2.PerformClick()
+            WaitFor(Function() OpenForm(Of FileRcv)() IsNot Nothing AndAlso OpenForm(Of FileRcv)().Visible)
+            Dim rcv As FileRcv = OpenForm(Of FileRcv)()
+            Assert.Contains("大小：4 KB", rcv.tbInfo.Text)
+            Assert.EndsWith("see you", rcv.tbInfo.Text)
+            Answering(Dismiss(seen), Sub()
+                                         rcv.btnCancel.PerformClick()
+                                         WaitFor(Function() OpenForm(Of FileSend)() Is Nothing)
+                                     End Sub)
+            Assert.Equal("对方取消了文件接收！", seen(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SenderStopsAndThePartialFileIsRemoved()
+        Dim source As String = MakeFile(20000000), saved As String = Target()
+        Dim seen As New List(Of String)
+        Using p As New Pair()
+            p.Send("hi")
+            Dim files As New DataObject(DataFormats.FileDrop, New String() {source})
+            Fire(p.AliceChat.Sendbox, "OnDragDrop", New DragEventArgs(files, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+            Dim rcv As FileRcv = Save(saved)
+            WaitFor(Function() rcv.pgPercent.Value > 0)
+            Answering(Dismiss(seen), Sub()
+                                         OpenForm(Of FileSend)().cmdCancel.PerformClick()
+                                         WaitFor(Function() rcv.IsDisposed)
+                                     End Sub)
+            Assert.Equal("对方取消了文件传送！", seen(0))
+            Assert.False(IO.File.Exists(saved))
+        End Using
+    End Sub
+End Class
