@@ -127,7 +127,8 @@ Public Class DDclient
         Sendbox.SelectionColor = Sendbox.ForeColor
     End Sub
     Private Sub Sendbox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Sendbox.KeyPress
-        If Asc(e.KeyChar) = 10 Then btnsend_Click(Nothing, Nothing)
+        ' Ctrl+Enter comes as LF on Windows and as CR with Ctrl held under Mono.
+        If Asc(e.KeyChar) = 10 Or (Asc(e.KeyChar) = 13 And ModifierKeys = Keys.Control) Then btnsend_Click(Nothing, Nothing)
     End Sub
     Private Sub Sendbox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Sendbox.MouseDown
         RichText = Me.Sendbox
