@@ -32,6 +32,10 @@ Public Class FileSend
         ByVal FileSize As Long, _
         ByVal sTxt As String)
 
+        '窗体可能已完成过一次传送
+        WkSocket = Nothing
+        Sentbyt = 0
+        cmdCancel.Text = "取消(&C)"
         Me.fileName = FileName
         Me.filePath = FilePath
         Me.FileSize = FileSize

@@ -31,6 +31,12 @@ Public Class FileTests
             Assert.Equal(IO.File.ReadAllBytes(source), IO.File.ReadAllBytes(saved))
             Assert.True(rcv.cmdOpen.Enabled)
             WaitFor(Function() OpenForm(Of FileSend)().lblStatus.Text.EndsWith("发送完毕！"))
+            ' The finished send window takes the next file.
+            rcv.Close()
+            Dim second As String = MakeFile(100), saved2 As String = Target()
+            Fire(p.AliceChat, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {second}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+            Save(saved2)
+            WaitFor(Function() IO.File.Exists(saved2) AndAlso New IO.FileInfo(saved2).Length = 100)
         End Using
     End Sub
 
