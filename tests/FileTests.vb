@@ -11,10 +11,16 @@ Public Class FileTests
         Return IO.Path.Combine(IO.Path.GetTempPath(), "recv" & Guid.NewGuid().ToString("N") & ".bin")
     End Function
 
+    Private Sub Drop(ByVal target As Control, ByVal path As String)
+        Dim files As New DataObject(DataFormats.FileDrop, New String() {path})
+        Fire(target, "OnDragDrop", New DragEventArgs(files, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+    End Sub
+
     ''' <summary>Waits for bob's receive window to offer the file, and saves it.</summary>
-    Private Function Save(ByVal path As String) As FileRcv
+    Private Function Save(ByVal path As String, Optional ByVal closeWhenDone As Boolean = False) As FileRcv
         WaitFor(Function() OpenForm(Of FileRcv)() IsNot Nothing AndAlso OpenForm(Of FileRcv)().Visible)
         Dim rcv As FileRcv = OpenForm(Of FileRcv)()
+        rcv.chkClose.Checked = closeWhenDone
         Answering(Choose(path), Sub() rcv.btnSave.PerformClick())
         Return rcv
     End Function
@@ -24,19 +30,20 @@ Public Class FileTests
         Dim source As String = MakeFile(50000), saved As String = Target()
         Using p As New Pair()
             p.Send("hi")
-            Dim files As New DataObject(DataFormats.FileDrop, New String() {source})
-            Fire(p.AliceChat, "OnDragDrop", New DragEventArgs(files, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
+            Drop(p.AliceChat, source)
             Dim rcv As FileRcv = Save(saved)
             WaitFor(Function() p.BobChat.ReciveBox.Text.Contains("接收完毕！"))
             Assert.Equal(IO.File.ReadAllBytes(source), IO.File.ReadAllBytes(saved))
             Assert.True(rcv.cmdOpen.Enabled)
             WaitFor(Function() OpenForm(Of FileSend)().lblStatus.Text.EndsWith("发送完毕！"))
-            ' The finished send window takes the next file.
+            ' The finished send window takes the next file; this receive window closes when done.
             rcv.Close()
-            Dim second As String = MakeFile(100), saved2 As String = Target()
-            Fire(p.AliceChat, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {second}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
-            Save(saved2)
-            WaitFor(Function() IO.File.Exists(saved2) AndAlso New IO.FileInfo(saved2).Length = 100)
+            saved = Target()
+            Drop(p.AliceChat, MakeFile(100))
+            rcv = Save(saved, True)
+            ' Sooner than Timer1, which closes it six seconds after the link is gone.
+            WaitFor(Function() rcv.IsDisposed, 3)
+            Assert.Equal(100, New IO.FileInfo(saved).Length)
         End Using
     End Sub
 
@@ -67,21 +74,29 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub SenderStopsAndThePartialFileIsRemoved()
-        Dim source As String = MakeFile(20000000), saved As String = Target()
+    Public Sub EitherSideStopsAndThePartialFileIsRemoved()
+        Dim source As String = MakeFile(20000000)
         Dim seen As New List(Of String)
         Using p As New Pair()
             p.Send("hi")
-            Dim files As New DataObject(DataFormats.FileDrop, New String() {source})
-            Fire(p.AliceChat.Sendbox, "OnDragDrop", New DragEventArgs(files, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link))
-            Dim rcv As FileRcv = Save(saved)
-            WaitFor(Function() rcv.pgPercent.Value > 0)
-            Answering(Dismiss(seen), Sub()
-                                         OpenForm(Of FileSend)().cmdCancel.PerformClick()
-                                         WaitFor(Function() rcv.IsDisposed)
-                                     End Sub)
-            Assert.Equal("对方取消了文件传送！", seen(0))
-            Assert.False(IO.File.Exists(saved))
+            For Each receiverStops As Boolean In {True, False}
+                Dim saved As String = Target()
+                Drop(p.AliceChat.Sendbox, source)
+                Dim rcv As FileRcv = Save(saved)
+                WaitFor(Function() rcv.pgPercent.Value > 0)
+                Answering(Dismiss(seen), Sub()
+                                             If receiverStops Then
+                                                 rcv.cmdCancelClose.PerformClick()
+                                             Else
+                                                 OpenForm(Of FileSend)().cmdCancel.PerformClick()
+                                             End If
+                                             WaitFor(Function() rcv.IsDisposed AndAlso OpenForm(Of FileSend)() Is Nothing)
+                                         End Sub)
+                Assert.False(IO.File.Exists(saved))
+            Next
+            ' In one process the receiver's own DoEvents may also show it the sender's close.
+            Assert.Equal("对方取消了文件接收！", seen.First())
+            Assert.Equal("对方取消了文件传送！", seen.Last())
         End Using
     End Sub
 End Class
