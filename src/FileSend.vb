@@ -21,6 +21,8 @@ Public Class FileSend
 
     Dim fs As IO.FileStream         '发送中的文件
 
+    Dim Stopping As Boolean = False '本方已要求停止，待对方下一次ACCEPT时通知
+
     Const PieceSize As Integer = 4096   '每块数据的长度
 
     Public Sub Link(ByVal TarIP As String, _
@@ -34,7 +36,10 @@ Public Class FileSend
 
         '窗体可能已完成过一次传送
         WkSocket = Nothing
+        fs = Nothing
+        Stopping = False
         Sentbyt = 0
+        pgPercent.Value = 0
         cmdCancel.Text = "取消(&C)"
         Me.fileName = FileName
         Me.filePath = FilePath
@@ -80,7 +85,10 @@ Public Class FileSend
             lblStatus.Text = "对方已同意接收，开始传送..."
             sender.SendData("FILE:" & fileName & ":" & FileSize & ":" & Commect)
         ElseIf Strings.Left(sData, 6) = "ACCEPT" Then
-            If Sentbyt < FileSize Then
+            If Stopping And Sentbyt < FileSize Then
+                '上一块已到达，关闭窗体时以DENIED代替下一块数据
+                Me.Close()
+            ElseIf Sentbyt < FileSize Then
                 '发送下一块数据
                 Dim dataArr(CInt(Math.Min(PieceSize, FileSize - Sentbyt)) - 1) As Byte
                 fs.Read(dataArr, 0, dataArr.Length)
@@ -94,6 +102,7 @@ Public Class FileSend
                 sender.Close()
                 lblStatus.Text = "文件：" & fileName & " 发送完毕！"
                 cmdCancel.Text = "关闭(&C)"
+                If Stopping Then Me.Close()
             End If
         End If
     End Sub
@@ -105,6 +114,12 @@ Public Class FileSend
     Private Sub FileSend_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         '传送中关闭将通知对方传送停止
         If WkSocket IsNot Nothing AndAlso WkSocket.GetState = WinsockStates.Connected Then
+            If fs IsNot Nothing And Not Stopping Then
+                '传送已开始：文件头或数据块仍在途中，等对方下一次ACCEPT
+                Stopping = True
+                e.Cancel = True
+                Exit Sub
+            End If
             WkSocket.SendData("DENIED")
         End If
         If fs IsNot Nothing Then fs.Close()

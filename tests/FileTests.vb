@@ -40,6 +40,7 @@ Public Class FileTests
             rcv.Close()
             saved = Target()
             Drop(p.AliceChat, MakeFile(100))
+            Assert.Equal(0, OpenForm(Of FileSend)().pgPercent.Value)
             rcv = Save(saved, True)
             ' Sooner than Timer1, which closes it six seconds after the link is gone.
             WaitFor(Function() rcv.IsDisposed, 3)
@@ -97,6 +98,44 @@ Public Class FileTests
             ' In one process the receiver's own DoEvents may also show it the sender's close.
             Assert.Equal("对方取消了文件接收！", seen.First())
             Assert.Equal("对方取消了文件传送！", seen.Last())
+        End Using
+    End Sub
+
+    ''' <summary>Waits for the peer to hear from the sender, and reads what came.</summary>
+    Private Function Heard(ByVal peer As Net.Sockets.Socket) As String
+        WaitFor(Function() peer.Available > 0)
+        Dim buf(peer.Available - 1) As Byte
+        Return Text.Encoding.UTF8.GetString(buf, 0, peer.Receive(buf))
+    End Function
+
+    ''' <summary>
+    ''' A stop while a piece is on its way waits for the receiver's next "ACCEPT" and sends
+    ''' "DENIED" in place of the next piece; after the last piece it sends nothing more.
+    ''' </summary>
+    <Theory>
+    <InlineData(5000, "DENIED")>
+    <InlineData(4096, "")>
+    Public Sub SenderStopWaitsForTheNextAccept(ByVal size As Integer, ByVal last As String)
+        Dim receiver As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, FreePort())
+        receiver.Start()
+        Dim send As New FileSend()
+        send.Show()
+        send.Link("127.0.0.1", CType(receiver.LocalEndpoint, Net.IPEndPoint).Port, "bob", FreePort(), "a.bin", MakeFile(size), size, "")
+        Using peer As Net.Sockets.Socket = receiver.AcceptSocket()
+            receiver.Stop()
+            Assert.StartsWith(".choosethis a.bin 0 " & size, Heard(peer))
+            peer.Send(Text.Encoding.UTF8.GetBytes(".ok"))
+            Assert.StartsWith("FILE:a.bin:" & size, Heard(peer))
+            peer.Send(Text.Encoding.UTF8.GetBytes("ACCEPT"))
+            WaitFor(Function() peer.Available >= 4096)
+            Assert.Equal(4096, peer.Receive(New Byte(8191) {}))
+            send.cmdCancel.PerformClick()
+            Assert.Throws(Of TimeoutException)(Sub() WaitFor(Function() peer.Available > 0, 1))
+            Assert.False(send.IsDisposed)
+            peer.Send(Text.Encoding.UTF8.GetBytes("ACCEPT"))
+            WaitFor(Function() send.IsDisposed)
+            Dim buf(99) As Byte
+            Assert.Equal(last, Text.Encoding.UTF8.GetString(buf, 0, peer.Receive(buf)))
         End Using
     End Sub
 End Class
