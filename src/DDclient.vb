@@ -77,13 +77,13 @@ Public Class DDclient
             ShowText("信息量太大，建议用文件传输方式发送！")
         End If
     End Sub
-    Public Sub ShowText(ByVal sText As String)
+    Public Sub ShowText(ByVal sText As String, Optional ByVal FromID As String = Nothing)
         Dim IsColor As Boolean
         On Error GoTo 100
         ReciveBox.SelectionFont = sfont
         ReciveBox.SelectionColor = Color.Blue
         ReciveBox.SelectionStart = ReciveBox.TextLength
-        ReciveBox.SelectedText = Format(Now(), "hh:mm:ss   ") & MyID & vbCr
+        ReciveBox.SelectedText = Format(Now(), "hh:mm:ss   ") & If(FromID, MyID) & vbCr
         If Mid(sText, 1, 1) = "{" And (sText.EndsWith("}" & vbCrLf) Or sText.EndsWith("}" & vbLf)) Then IsColor = True
         If IsColor Then
             ReciveBox.SelectedRtf = sText
@@ -228,7 +228,9 @@ Public Class DDclient
             OpenF.ShowDialog()
             If OpenF.FileName = "" Then Exit Sub
             Dim mdt As System.Windows.Forms.IDataObject = New System.Windows.Forms.DataObject()
-            mdt.SetData(System.Drawing.Image.FromFile(OpenF.FileName))
+            Using pic As System.Drawing.Image = System.Drawing.Image.FromFile(OpenF.FileName)
+                mdt.SetData(New System.Drawing.Bitmap(pic))
+            End Using
             System.Windows.Forms.Clipboard.SetDataObject(mdt, True)
             Sendbox.SelectionStart = Sendbox.TextLength
             Sendbox.Paste()
@@ -299,7 +301,7 @@ Public Class DDclient
         Dim Comm As String = ""
         Dim sText As String = ""
         sender.GetData(sText)
-        Comm = sText.Substring(0, 5)
+        Comm = Mid(sText, 1, 5)
         If Comm = ">:fil" Then
             RecFrm = New FileRcv()
             RecFrm.CreateGraphics()
@@ -324,17 +326,17 @@ Public Class DDclient
         Dim Comm As String
         Comm = ""
         sender.GetData(sText)
-        Comm = sText.Substring(0, 5)
+        Comm = Mid(sText, 1, 5)
         If Comm = ">:fil" Then
             RecFrm = New FileRcv()
             RecFrm.CreateGraphics()
             RecFrm.Link(WkSocket.RemoteIP, WkSocket.RemotePort, WkSocket.LocalPort, TarId, "")
             Exit Sub
         ElseIf Comm = ".link" Then
-            WkSocket = sckConnect
+            WkSocket = sckListen
             RaiseEvent LinkIn(TarId)
             PokeLink(sender, True)
-            sckListen.Close()
+            sckConnect.Close()
             Exit Sub
         ElseIf Comm = ".w+++" Then
             picturebox4.Text = "Open"
@@ -356,13 +358,13 @@ Public Class DDclient
         End If
     End Sub
     Private Sub ReciveText(ByVal sText As String)
-        Dim comm As String = sText.Substring(0, 5)
+        Dim comm As String = Mid(sText, 1, 5)
         If comm = ">:DDb" Then
             ddText = sText.Substring(5)
         Else
             ddText += sText
         End If
-        comm = ddText.Substring(ddText.Length - 5)
+        comm = Strings.Right(ddText, 5)
 
         If comm = "eDD:<" Then
             If Not Me.Visible Then
@@ -372,7 +374,7 @@ Public Class DDclient
             picturebox4.Text = "Open"
             FlashWindow(Me.Handle.ToInt32(), 1)
             ddText = ddText.Substring(0, ddText.Length - 5)
-            ShowText(ddText)
+            ShowText(ddText, TarId)
             ddText = ""
         End If
     End Sub

@@ -54,7 +54,7 @@ Public Class FileRcv
         '                 还是由于错误而自动停止传输)
         '  ReciveEND：当文件接收完毕时发生通知程序可以提示用户接收已经完毕
 
-        On Error Resume Next
+        On Error GoTo Rhand
         Dim thisCommand As String       '接收的数据
         Dim Point1 As Integer           '查找文件名的起始点索引指针
         Dim Point2 As Integer           '查找文件名的终止点索引指针
@@ -69,6 +69,7 @@ Public Class FileRcv
                 MessageBox.Show("对方取消了文件传送！", ZX, _
                     MessageBoxButtons.OK, _
                     MessageBoxIcon.Information)
+                CanUnload = True
                 Me.Close()
             End If
 
@@ -113,9 +114,10 @@ Public Class FileRcv
         lblDownloaded.Text = "已接收 " & Int(pgPercent.Value) & _
             "%  " & Me.Receivedbyt \ 1024 & _
             "Kb/" & Me.FileSize \ 1024 & _
-            "Kb @ " & (BytesTotal / 1.024) \ (System.Environment.TickCount - sTime) & " Kb\秒"
+            "Kb @ " & (BytesTotal / 1.024) \ Math.Max(1, System.Environment.TickCount - sTime) & " Kb\秒"
         ' Set after the label is built, so the rate covers the gap since the previous chunk. Bytes
-        ' / 1.024 over milliseconds is KB per second, e.g. 4096 bytes in 4 ms shows 1000.
+        ' / 1.024 over milliseconds is KB per second, e.g. 4096 bytes in 4 ms shows 1000; a gap
+        ' under 1 ms counts as 1 ms.
         sTime = System.Environment.TickCount
 
         ReDim dataArr(BytesTotal - 1)       '为接收数据定义缓冲数组大小
@@ -197,7 +199,7 @@ Rhand:
         End If
 
         '尚未到达文件末尾时通道就已经强迫关闭了
-        If Not Complete And pgPercent.Value < 98 Then
+        If Not Complete And Receivedbyt < Me.FileSize Then
             MsgBox("文件传送意外终止！请检查接收的文件是否完整、可用！", vbCritical, "传送失败")
             CanUnload = True
             FileClose(FileNum) '关闭文件
@@ -215,14 +217,14 @@ Rhand:
         Me.TarID = TarID
         Timer1.Enabled = True
         Try
+            sckListen.LocalPort = MyPort
+            sckListen.Listen(5)
+
             sckConnect.RemoteIP = TarIP
             sckConnect.RemotePort = TarPort
             ' The client connects out and listens at the same time. Whichever socket first
             ' receives ".choosethis" becomes the data channel.
             sckConnect.Connect(TarIP, TarPort)
-
-            sckListen.LocalPort = MyPort
-            sckListen.Listen(5)
 
             Me.Text = "正在接收来自" & TarID & "的文件"
 

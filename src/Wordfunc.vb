@@ -6,7 +6,7 @@ Module Wordfunc
     ''' </summary>
     Public Declare Function GetPrivateProfileInt Lib "kernel32" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpKeyName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpString As String, ByVal lpFileName As String) As Integer
 
 
     Public PlaySound As Boolean = True
@@ -190,7 +190,7 @@ Module Wordfunc
     Public Sub DelIniKey(ByVal SectionName As String, ByVal KeyWord As String)
         Dim R As Integer
         Dim MyKey As String
-        MyKey = CStr(0)
+        MyKey = vbNullString
         R = WritePrivateProfileString(SectionName, KeyWord, MyKey, AppProFileName(iniFileName))
     End Sub
 
@@ -201,7 +201,7 @@ Module Wordfunc
         Dim MyKey As String
         Dim MyIniData As String
 
-        MyKey = CStr(0)
+        MyKey = vbNullString
         MyIniData = ""
         R = WritePrivateProfileString(SectionName, MyKey, MyIniData, AppProFileName(iniFileName))
     End Sub

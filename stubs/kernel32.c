@@ -100,26 +100,27 @@ int GetPrivateProfileIntA(const char *app, const char *key, int def, const char 
     return end == buf ? def : (int)n;
 }
 
+/* A NULL key removes the whole section, a NULL value the key. */
 int WritePrivateProfileStringA(const char *app, const char *key, const char *value, const char *file)
 {
     char *text = read_all(file), *rest = text, *line, *name, *old, *path, *sec;
     size_t len = text ? strlen(text) : 0;
     /* A line grows at most to twice its length with its CR LF; one key line and header are added. */
-    char *out = malloc(2 * len + strlen(app) + strlen(key) + strlen(value) + 16), *o = out;
+    char *out = malloc(2 * len + strlen(app) + (key ? strlen(key) : 0) + (value ? strlen(value) : 0) + 16), *o = out;
     char *copy = malloc(len + 1);
-    int in = 0, done = 0;
+    int in = 0, done = !key || !value;
     FILE *f;
     /* Copies the file line by line, replacing the key's value or adding it at the section's end. */
     while ((line = next_line(&rest))) {
         if ((sec = section_of(strcpy(copy, line)))) {
             if (in && !done) { o += sprintf(o, "%s=%s\r\n", key, value); done = 1; }
             in = strcasecmp(sec, app) == 0;
-        } else if (in && !done && (name = key_of(strcpy(copy, line), &old)) && strcasecmp(name, key) == 0) {
-            o += sprintf(o, "%s=%s\r\n", name, value);
+        } else if (in && key && (!done || !value) && (name = key_of(strcpy(copy, line), &old)) && strcasecmp(name, key) == 0) {
+            if (value) o += sprintf(o, "%s=%s\r\n", name, value);
             done = 1;
             continue;
         }
-        o += sprintf(o, "%s\r\n", line);
+        if (!in || key) o += sprintf(o, "%s\r\n", line);
     }
     if (!done) {
         if (!in) o += sprintf(o, "[%s]\r\n", app);

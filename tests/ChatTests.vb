@@ -38,11 +38,51 @@ Public Class ChatTests
             p.Send("hello bob")
             WaitFor(Function() p.BobChat.ReciveBox.Text.Contains("hello bob"))
             Assert.Contains("hello bob", p.AliceChat.ReciveBox.Text)
+            ' Each side labels the message with the id of the one who wrote it.
+            Assert.Contains("   alice", p.BobChat.ReciveBox.Text)
+            Assert.DoesNotContain("   bob", p.BobChat.ReciveBox.Text)
             Assert.DoesNotContain("rtf1", p.BobChat.ReciveBox.Text)
             ' Ctrl+Enter in the message box sends too.
             p.AliceChat.Sendbox.Text = "second"
             Fire(p.AliceChat.Sendbox, "OnKeyPress", New KeyPressEventArgs(ChrW(10)))
             WaitFor(Function() p.BobChat.ReciveBox.Text.Contains("second"))
+        End Using
+    End Sub
+
+    ''' <summary>bob's side of the link sends a message in pieces shorter than five characters.</summary>
+    Private Sub SendInPieces(ByVal peer As Net.Sockets.Socket, ByVal c As DDclient, ByVal words As String)
+        For Each piece As String In {">:DDb" & words, "eD", "D:<"}
+            peer.Send(Text.Encoding.UTF8.GetBytes(piece))
+            ' Each piece is read on its own.
+            Dim later As Date = Now.AddMilliseconds(300)
+            WaitFor(Function() Now > later)
+        Next
+        WaitFor(Function() c.ReciveBox.Text.Contains(words))
+    End Sub
+
+    <Fact>
+    Public Sub MessageInShortPiecesArrivesOnEitherSocket()
+        Using p As New Pair(False)
+            Dim c As DDclient = p.AliceChat
+            Using peer As New Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Tcp)
+                peer.Connect("127.0.0.1", c.sckListen.LocalPort)
+                WaitFor(Function() p.A.lstFriends.Items(0).ToString() = "bob (在线)")
+                SendInPieces(peer, c, "to the listener")
+            End Using
+            WaitFor(Function() p.A.lstFriends.Items(0).ToString() = "bob (离线)")
+            ' alice links out herself when she next sends.
+            Dim bob As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, c.TarPort)
+            bob.Start()
+            Dim linked = Threading.Tasks.Task.Run(Function()
+                                                      Dim s As Net.Sockets.Socket = bob.AcceptSocket()
+                                                      s.Send(Text.Encoding.UTF8.GetBytes(".link"))
+                                                      Return s
+                                                  End Function)
+            p.Send("hi")
+            bob.Stop()
+            Using peer As Net.Sockets.Socket = linked.Result
+                SendInPieces(peer, c, "to the connection")
+            End Using
         End Using
     End Sub
 

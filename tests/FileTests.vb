@@ -108,6 +108,58 @@ Public Class FileTests
         Return Text.Encoding.UTF8.GetString(buf, 0, peer.Receive(buf))
     End Function
 
+    ''' <summary>Plays alice's send window over a plain socket: offers a file, and bob saves it at path.</summary>
+    Private Function Offer(ByVal size As Integer, ByVal path As String, ByRef rcv As FileRcv) As Net.Sockets.Socket
+        Dim alice As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, FreePort())
+        alice.Start()
+        rcv = New FileRcv()
+        rcv.Link("127.0.0.1", CType(alice.LocalEndpoint, Net.IPEndPoint).Port, FreePort(), "alice", "")
+        Offer = alice.AcceptSocket()
+        alice.Stop()
+        Offer.Send(Text.Encoding.UTF8.GetBytes(".choosethis a.bin 0 " & size))
+        Save(path)
+        Assert.Equal(".ok", Heard(Offer))
+        If size = 0 Then Exit Function
+        Offer.Send(Text.Encoding.UTF8.GetBytes("FILE:a.bin:" & size & ":"))
+        Assert.Equal("ACCEPT", Heard(Offer))
+    End Function
+
+    <Fact>
+    Public Sub ReceiverTellsOfATransferThatFails()
+        Dim seen As New List(Of String)
+        Dim rcv As FileRcv = Nothing
+        ' alice stops before the header: bob is told once, and sends nothing back.
+        Using peer As Net.Sockets.Socket = Offer(0, Target(), rcv)
+            Answering(Dismiss(seen), Sub()
+                                         peer.Send(Text.Encoding.UTF8.GetBytes("DENIED"))
+                                         WaitFor(Function() rcv.IsDisposed)
+                                     End Sub)
+            Assert.Equal({"对方取消了文件传送！"}, seen)
+            Assert.Equal(0, peer.Receive(New Byte(99) {}))
+        End Using
+        ' The link drops after more than 98 percent has come: the file is closed with what came.
+        Dim saved As String = Target()
+        Using peer As Net.Sockets.Socket = Offer(4100, saved, rcv)
+            peer.Send(New Byte(4095) {})
+            Assert.StartsWith("ACCEPT", Heard(peer))
+        End Using
+        Answering(Dismiss(seen), Sub() WaitFor(Function() rcv.IsDisposed))
+        Assert.Equal("文件传送意外终止！请检查接收的文件是否完整、可用！", seen(1))
+        Assert.Equal(4096, New IO.FileInfo(saved).Length)
+        ' The place chosen can't be written: bob is told, and alice gets no "ACCEPT".
+        saved = Target()
+        Using peer As Net.Sockets.Socket = Offer(5000, saved, rcv)
+            IO.Directory.CreateDirectory(saved)
+            Answering(Dismiss(seen), Sub()
+                                         peer.Send(New Byte(4095) {})
+                                         WaitFor(Function() seen.Count = 3)
+                                     End Sub)
+            Assert.Equal("文件传输出现错误，传输终止，请重新传送文件！", seen(2))
+            Assert.Equal(0, peer.Receive(New Byte(99) {}))
+        End Using
+        rcv.Dispose()
+    End Sub
+
     ''' <summary>
     ''' A stop while a piece is on its way waits for the receiver's next "ACCEPT" and sends
     ''' "DENIED" in place of the next piece; after the last piece it sends nothing more.

@@ -17,11 +17,12 @@ Public Class WordfuncTests
         SetIniS("Other", "x", "1")
         Assert.Equal(4, GetIniInfo("Net"))
         DelIniKey("Net", "host")
-        Assert.Equal("0", GetIniS("Net", "host"))
         ' GetIniS reads through a 144-character buffer.
         SetIniS("Net", "long", New String("a"c, 200))
         Assert.Equal(143, GetIniS("Net", "long").Length)
-        Assert.StartsWith("[Net]" & vbCrLf & "host=0" & vbCrLf, IO.File.ReadAllText(AppProFileName("t_wordfunc")))
+        Assert.StartsWith("[Net]" & vbCrLf & "missing=first" & vbCrLf, IO.File.ReadAllText(AppProFileName("t_wordfunc")))
+        DelIniSec("Net")
+        Assert.Equal("[Other]" & vbCrLf & "x=1" & vbCrLf, IO.File.ReadAllText(AppProFileName("t_wordfunc")))
     End Sub
 
     <Fact>
