@@ -108,8 +108,11 @@ Public Class FileTests
         Return Text.Encoding.UTF8.GetString(buf, 0, peer.Receive(buf))
     End Function
 
-    ''' <summary>Plays alice's send window over a plain socket: offers a file, and bob saves it at path.</summary>
-    Private Function Offer(ByVal size As Integer, ByVal path As String, ByRef rcv As FileRcv) As Net.Sockets.Socket
+    ''' <summary>
+    ''' Plays alice's send window over a plain socket: offers a file, bob saves it at path, and
+    ''' alice sends the header unless told not to.
+    ''' </summary>
+    Private Function Offer(ByVal size As Integer, ByVal path As String, ByRef rcv As FileRcv, Optional ByVal header As Boolean = True) As Net.Sockets.Socket
         Dim alice As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, FreePort())
         alice.Start()
         rcv = New FileRcv()
@@ -119,7 +122,7 @@ Public Class FileTests
         Offer.Send(Text.Encoding.UTF8.GetBytes(".choosethis a.bin 0 " & size))
         Save(path)
         Assert.Equal(".ok", Heard(Offer))
-        If size = 0 Then Exit Function
+        If Not header Then Exit Function
         Offer.Send(Text.Encoding.UTF8.GetBytes("FILE:a.bin:" & size & ":"))
         Assert.Equal("ACCEPT", Heard(Offer))
     End Function
@@ -129,7 +132,7 @@ Public Class FileTests
         Dim seen As New List(Of String)
         Dim rcv As FileRcv = Nothing
         ' alice stops before the header: bob is told once, and sends nothing back.
-        Using peer As Net.Sockets.Socket = Offer(0, Target(), rcv)
+        Using peer As Net.Sockets.Socket = Offer(5000, Target(), rcv, False)
             Answering(Dismiss(seen), Sub()
                                          peer.Send(Text.Encoding.UTF8.GetBytes("DENIED"))
                                          WaitFor(Function() rcv.IsDisposed)
