@@ -22,7 +22,7 @@ Public Class DDclient
             SendFile(files)
         Next
     End Sub
-    Private Sub Form1_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+    Private Sub DDclient_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Dim files As String
         For Each files In e.Data.GetData(DataFormats.FileDrop)
             SendFile(files)
@@ -45,7 +45,7 @@ Public Class DDclient
             End If
         End If
     End Sub
-    Private Sub Form1_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub DDclient_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         e.Effect = DragDropEffects.Link
 
     End Sub
@@ -241,7 +241,7 @@ Public Class DDclient
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         System.Diagnostics.Process.Start("http://www.mivenix.com")
     End Sub
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendFile.Click
+    Private Sub btnSendFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendFile.Click
         SendFile()
     End Sub
     Private Sub SendFile(Optional ByVal File1 As String = "")

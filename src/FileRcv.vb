@@ -37,7 +37,7 @@ Public Class FileRcv
 
     Dim Comment As String = ""          '文件头中的附言
 
-    Dim sTime As Double                 '上次接收数据时间
+    Dim lastTime As Double              '上次接收数据时间
 
     Dim Complete As Boolean = False     '文件传输完毕标志
 
@@ -114,11 +114,11 @@ Public Class FileRcv
         lblDownloaded.Text = "已接收 " & Int(pgPercent.Value) & _
             "%  " & Me.Receivedbyt \ 1024 & _
             "Kb/" & Me.FileSize \ 1024 & _
-            "Kb @ " & (BytesTotal / 1.024) \ Math.Max(1, System.Environment.TickCount - sTime) & " Kb\秒"
+            "Kb @ " & (BytesTotal / 1.024) \ Math.Max(1, System.Environment.TickCount - lastTime) & " Kb\秒"
         ' Set after the label is built, so the rate covers the gap since the previous chunk. Bytes
         ' / 1.024 over milliseconds is KB per second, e.g. 4096 bytes in 4 ms shows 1000; a gap
         ' under 1 ms counts as 1 ms.
-        sTime = System.Environment.TickCount
+        lastTime = System.Environment.TickCount
 
         ReDim dataArr(BytesTotal - 1)       '为接收数据定义缓冲数组大小
         sender.GetData(dataArr) '从通道接收数据
@@ -313,7 +313,7 @@ Rhand:
         Application.DoEvents()
     End Sub
 
-    Private Sub frmRcv_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub FileRcv_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Dim ret As Integer
         '下载过程中按取消将会导致连接自动关闭。
 

@@ -130,7 +130,7 @@ Module Wordfunc
         If R > 0 Then
             GetSize = 1
             GetString = ""
-            While GetSize <= 144
+            While GetSize <= RetLen
                 If Asc(Mid(RetStr, GetSize, 1)) <> 0 Then
                     GetString = GetString & Mid(RetStr, GetSize, 1)
                     GetSize = GetSize + 1
@@ -167,20 +167,15 @@ Module Wordfunc
 
     ' Set Ini String
     Public Sub SetIniS(ByVal SectionName As String, ByVal KeyWord As String, ByVal ValStr As String)
-        Dim R As Integer
-        R = WritePrivateProfileString(SectionName, KeyWord, ValStr, AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, KeyWord, ValStr, AppProFileName(iniFileName))
     End Sub
 
 
     ' Set Ini Integer
     Public Sub SetIniN(ByVal SectionName As String, ByVal KeyWord As String, ByVal ValInt As Integer)
-        Dim R As Integer
-        Dim MyProfile As String
-
         ' Str puts a space before non-negative numbers, so 5 is written as " 5" and -5 as "-5".
-        MyProfile = Str(ValInt)
         Try
-            R = WritePrivateProfileString(SectionName, KeyWord, MyProfile, AppProFileName(iniFileName))
+            WritePrivateProfileString(SectionName, KeyWord, Str(ValInt), AppProFileName(iniFileName))
         Catch ex As Exception
             Exit Sub
         End Try
@@ -189,30 +184,19 @@ Module Wordfunc
 
     ' Delete One KeyWord Value
     Public Sub DelIniKey(ByVal SectionName As String, ByVal KeyWord As String)
-        Dim R As Integer
-        Dim MyKey As String
-        MyKey = vbNullString
-        R = WritePrivateProfileString(SectionName, KeyWord, MyKey, AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, KeyWord, vbNullString, AppProFileName(iniFileName))
     End Sub
 
 
     ' Delete Section
     Public Sub DelIniSec(ByVal SectionName As String)
-        Dim R As Integer
-        Dim MyKey As String
-        Dim MyIniData As String
-
-        MyKey = vbNullString
-        MyIniData = ""
-        R = WritePrivateProfileString(SectionName, MyKey, MyIniData, AppProFileName(iniFileName))
+        WritePrivateProfileString(SectionName, vbNullString, "", AppProFileName(iniFileName))
     End Sub
 
     ' Get Application path
     Public Function AppProFileName(ByVal iniFileName As String) As String
-        Dim MyProfile As String
         ' The file sits next to the executable, so "local" gives "<app folder>\local.ini".
-        MyProfile = My.Application.Info.DirectoryPath & "\" & iniFileName & ".ini"
-        Return MyProfile
+        Return My.Application.Info.DirectoryPath & "\" & iniFileName & ".ini"
     End Function
     Function GetIniInfo(ByVal iniSection As String) As Short
         ' The reader is opened outside the Try, so a missing file throws to the caller.
