@@ -28,6 +28,7 @@ Partial Class TGWinsock
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing AndAlso mInvoker IsNot Nothing Then mInvoker.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -10,7 +10,9 @@ End Enum
 
 ''' <summary>
 ''' Winsock-style TCP component: it listens or connects, and raises its events on the thread of
-''' SynchronizingObject, one received piece at a time.
+''' SynchronizingObject, one received piece at a time. The events go through a control of its own
+''' made on that thread: a form recreates its handle (FileRcv's ShowInTaskbar), and an Invoke
+''' meanwhile fails or makes the window on the socket's thread.
 ''' </summary>
 Partial Public Class TGWinsock
     Public Event ConnectionRequest(ByVal sender As TGWinsock, ByVal requestID As Socket)
@@ -32,6 +34,7 @@ Partial Public Class TGWinsock
     Dim mListener As Socket     '监听中的套接字
     Dim mSocket As Socket       '连接（或正在连接）的套接字
     Dim mData() As Byte = {}    '最近收到的一块数据
+    Dim mInvoker As Control     '在 SynchronizingObject 的线程上创建，事件经它转到该线程
 
     Public Function GetState() As WinsockStates
         Return mState
@@ -108,7 +111,12 @@ Partial Public Class TGWinsock
         Return s
     End Function
 
+    ''' <summary>Starts a socket thread; the first one, started on the owner's thread, makes mInvoker.</summary>
     Private Sub Start(ByVal work As Threading.ThreadStart)
+        If mInvoker Is Nothing AndAlso SynchronizingObject IsNot Nothing Then
+            mInvoker = New Control()
+            mInvoker.CreateControl()
+        End If
         Dim t As New Threading.Thread(work)
         t.IsBackground = True
         t.Start()
@@ -117,8 +125,8 @@ Partial Public Class TGWinsock
     ''' <summary>Runs an event on SynchronizingObject's thread and waits for it.</summary>
     Private Sub Raise(ByVal work As Action)
         Try
-            If SynchronizingObject IsNot Nothing AndAlso SynchronizingObject.InvokeRequired Then
-                SynchronizingObject.Invoke(work, Nothing)
+            If mInvoker IsNot Nothing AndAlso mInvoker.InvokeRequired Then
+                mInvoker.Invoke(work)
             Else
                 work()
             End If

@@ -1,4 +1,4 @@
-Imports System.Threading
+﻿Imports System.Threading
 
 Public Class TGWinsockTests
     Private Function NewSocket(ByVal owner As Form) As TGWinsock
@@ -60,6 +60,39 @@ Public Class TGWinsockTests
             Application.DoEvents()
             Assert.Equal(New String() {"server disconnected"}, log.Skip(4).ToArray())
             Assert.Equal(WinsockStates.Closed, server.GetState())
+        End Using
+    End Sub
+
+    ''' <summary>FileRcv's ShowInTaskbar recreates its handle while its sockets run.</summary>
+    <Fact>
+    Public Sub NoPieceIsLostWhileTheOwnerRecreatesItsHandle()
+        Using f As New Form()
+            Dim h As IntPtr = f.Handle
+            Dim server As TGWinsock = NewSocket(f)
+            Dim received As Integer = 0, elsewhere As Integer = 0, ui As Thread = Thread.CurrentThread
+            AddHandler server.ConnectionRequest, Sub(s, id) s.Accept(id)
+            AddHandler server.DataArrival, Sub(s, n) received += n
+            AddHandler f.HandleCreated, Sub() If Thread.CurrentThread IsNot ui Then elsewhere += 1
+            server.LocalPort = FreePort()
+            server.Listen(5)
+            Dim peer = Tasks.Task.Run(Sub()
+                                          Using c As New Net.Sockets.TcpClient("127.0.0.1", server.LocalPort)
+                                              c.NoDelay = True
+                                              For i As Integer = 1 To 300
+                                                  c.GetStream().WriteByte(1)
+                                                  Thread.Sleep(2)
+                                              Next
+                                              Thread.Sleep(500)
+                                          End Using
+                                      End Sub)
+            Dim limit As Date = Now.AddSeconds(15)
+            While received < 300 AndAlso Now < limit
+                f.ShowInTaskbar = Not f.ShowInTaskbar
+                Application.DoEvents()
+            End While
+            peer.Wait()
+            Assert.Equal(300, received)
+            Assert.Equal(0, elsewhere)
         End Using
     End Sub
 
