@@ -85,6 +85,7 @@ Public Class TGWinsockTests
                                               Thread.Sleep(500)
                                           End Using
                                       End Sub)
+            ' Not WaitFor: its pause between checks leaves too few recreations to meet a piece.
             Dim limit As Date = Now.AddSeconds(15)
             While received < 300 AndAlso Now < limit
                 f.ShowInTaskbar = Not f.ShowInTaskbar
